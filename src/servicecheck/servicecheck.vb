@@ -3,6 +3,7 @@ Imports Microsoft.Win32
 Imports System.Net.Mail
 Namespace servicecheck
 Public Class servicecheck
+    Dim s1, s2 As Integer
     ''' <summary>
     ''' Status is read once, then the controller is disposed. The result is a snapshot at call time.
     ''' A name with no matching service makes the read throw.
