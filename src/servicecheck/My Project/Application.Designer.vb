@@ -13,5 +13,9 @@ Namespace My
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.servicecheck.servicecheck
         End Sub
+
+        Private Sub MyApplication_Shutdown(sender As Object, e As EventArgs) Handles Me.Shutdown
+            If Me.SaveMySettingsOnExit Then My.Settings.Save()
+        End Sub
     End Class
 End Namespace

@@ -11,10 +11,6 @@ Namespace My
             End Get
         End Property
 
-        Shared Sub New()
-            AddHandler My.Application.Shutdown, Sub(sender, e) If My.Application.SaveMySettingsOnExit Then defaultInstance.Save()
-        End Sub
-
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("0")>
         Public Property mailalert() As Integer
             Get
