@@ -61,8 +61,9 @@ Public Class ServiceCheckTests
         Return icon.ToBitmap().GetPixel(8, 8)
     End Function
 
-    Private Shared Sub AssertTray(form As servicecheck.servicecheck, icon As Drawing.Icon, balloon As String)
-        Assert.Equal(Colour(icon), Colour(form.systray_notify.Icon))
+    ' The tray shows the icon file of that name, and the balloon text.
+    Private Shared Sub AssertTray(form As servicecheck.servicecheck, icon As String, balloon As String)
+        Assert.Equal(Colour(New Drawing.Icon(GetType(ServiceCheckTests).Assembly.GetManifestResourceStream(icon + ".ico"))), Colour(form.systray_notify.Icon))
         Assert.Equal(balloon, form.systray_notify.BalloonTipText)
     End Sub
 
@@ -71,16 +72,16 @@ Public Class ServiceCheckTests
         SetHost("MSSQLSERVER=Running", "SQLEXPRESS=Stopped")
         Dim form = Start()
         Assert.Equal("Default Instance: Running" + vbCrLf + "SQLEXPRESS Instance: Stopped" + vbCrLf, form.Label4.Text)
-        AssertTray(form, My.Resources.running_orange, "One of the SQL Services is down")
+        AssertTray(form, "running_orange", "One of the SQL Services is down")
         form.Close()
 
         SetHost("MSSQLSERVER=Stopped", "SQLEXPRESS=Paused")
         form = Start()
-        AssertTray(form, My.Resources._stop, "All SQL Services are down")
+        AssertTray(form, "_stop", "All SQL Services are down")
         form.Close()
 
         SetHost("MSSQLSERVER=Running", "SQLEXPRESS=Running")
-        AssertTray(Start(), My.Resources.running, "")
+        AssertTray(Start(), "running", "")
         Assert.Empty(answered)
     End Sub
 
@@ -91,7 +92,7 @@ Public Class ServiceCheckTests
         SetHost("MSSQLSERVER=Running", "SQLEXPRESS=Stopped")
         form.CheckStatusToolStripMenuItem.PerformClick()
         Assert.Equal("Default Instance: Running" + vbCrLf + "SQLEXPRESS Instance: Stopped" + vbCrLf, form.Label4.Text)
-        AssertTray(form, My.Resources.running_orange, "One of the SQL Services is down")
+        AssertTray(form, "running_orange", "One of the SQL Services is down")
     End Sub
 
     <Fact>
@@ -105,7 +106,7 @@ Public Class ServiceCheckTests
             Application.DoEvents()
         End While
         Assert.Equal("Default Instance: Stopped" + vbCrLf, form.Label4.Text)
-        AssertTray(form, My.Resources._stop, "All SQL Services are down")
+        AssertTray(form, "_stop", "All SQL Services are down")
     End Sub
 
     <Fact>
