@@ -160,6 +160,14 @@ Public Class ServiceCheckTests
                      {CStr(My.Settings.mailalert), My.Settings.servername, CStr(My.Settings.serverport), My.Settings.recipents, My.Settings.from})
         Assert.False(form.CheckBox1.Enabled)
         Assert.True(form.TextBox2.ReadOnly)
+
+        ' A port that is no number is refused like an empty one.
+        form.Button1.PerformClick()
+        form.TextBox2.Text = "2525x"
+        form.Button2.PerformClick()
+        Assert.Equal({"Please provide Mail Server Port Number", "Settings Saved"}, answered.Skip(2))
+        Assert.Equal(25, My.Settings.serverport)
+        Assert.True(form.TextBox2.ReadOnly)
     End Sub
 
     <Fact>

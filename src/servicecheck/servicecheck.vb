@@ -128,23 +128,24 @@ Public Class servicecheck
 
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Dim port As Integer
         If CheckBox1.Checked Then
             My.Settings.mailalert = 1
         Else
             My.Settings.mailalert = 0
         End If
-        ' An empty field keeps its stored value. The other fields are still saved, and the
-        ' confirmation and re-locking still follow.
+        ' An empty field, or a port that is no whole number, keeps its stored value. The other
+        ' fields are still saved, and the confirmation and re-locking still follow.
         If TextBox1.Text = "" Then
             MsgBox("Please provide Mail Server Name", MsgBoxStyle.Exclamation)
         Else
             My.Settings.servername = TextBox1.Text
         End If
 
-        If TextBox2.Text = "" Then
+        If Not Integer.TryParse(TextBox2.Text, port) Then
             MsgBox("Please provide Mail Server Port Number", MsgBoxStyle.Exclamation)
         Else
-            My.Settings.serverport = CInt(TextBox2.Text)
+            My.Settings.serverport = port
         End If
 
         If TextBox3.Text = "" Then
