@@ -10,8 +10,11 @@ Public Class servicecheck
     ''' </summary>
     Public Function GetServiceStatus(ByVal strServiceName As String) As ServiceControllerStatus
         Dim sc As New ServiceController(strServiceName)
-        GetServiceStatus = sc.Status
-        sc.Dispose()
+        Try
+            GetServiceStatus = sc.Status
+        Finally
+            sc.Dispose()
+        End Try
     End Function
     Friend Function GetServers() As List(Of String)
         Dim instances As New List(Of String)
@@ -29,6 +32,7 @@ Public Class servicecheck
             rkInstances = rkLocal.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server")
             'Get the instances (named and default) of the sql server
             strInstances = rkInstances.GetValue("InstalledInstances")
+            rkInstances.Close()
             ' The label is rebuilt from scratch on each pass, one line per instance.
             Label4.Text = ""
             'Add instances to list
@@ -107,6 +111,8 @@ Public Class servicecheck
                 message.Body = "One or more instances of SQL Server is NOT RUNNING on " + System.Environment.MachineName + " machine. Please check ASAP"
 
                 mailClient.Send(message)
+                message.Dispose()
+                mailClient.Dispose()
             Catch excp As System.Exception
                 MsgBox(excp.ToString)
             End Try
@@ -228,6 +234,8 @@ Public Class servicecheck
                 message.Body = "One or more instances of SQL Server is NOT RUNNING on " + System.Environment.MachineName + " machine. Please check ASAP"
 
                 mailClient.Send(message)
+                message.Dispose()
+                mailClient.Dispose()
             Catch excp As System.Exception
                 MsgBox(excp.ToString)
             End Try
@@ -265,6 +273,8 @@ Public Class servicecheck
                 message.Subject = "SQL Server Services Down on " + System.Environment.MachineName
                 message.Body = "One or more instances of SQL Server is NOT RUNNING on " + System.Environment.MachineName + " machine. Please check ASAP"
                 mailClient.Send(message)
+                message.Dispose()
+                mailClient.Dispose()
             Catch excp As System.Exception
                 ' On this manual path, mail errors go only to the console, not to a message box.
                 System.Console.WriteLine(excp.ToString)
