@@ -228,7 +228,7 @@ Public Class ServiceCheckTests
     End Sub
 
     <Fact>
-    Public Sub FailedMailShowsItsMessageAtStartAndGoesToTheConsoleFromCheckStatus()
+    Public Sub FailedMailShowsItsMessageAtStartAndFromCheckStatus()
         Dim closed As New TcpListener(Net.IPAddress.Loopback, 0)
         closed.Start()
         SetMail(CType(closed.LocalEndpoint, Net.IPEndPoint).Port)
@@ -237,15 +237,9 @@ Public Class ServiceCheckTests
         Dim form = Start()
         Assert.StartsWith("System.Net.Mail.SmtpException", Assert.Single(answered))
 
-        Dim console As New StringWriter()
-        System.Console.SetOut(console)
-        Try
-            form.CheckStatusToolStripMenuItem.PerformClick()
-        Finally
-            System.Console.SetOut(New StreamWriter(System.Console.OpenStandardOutput()) With {.AutoFlush = True})
-        End Try
-        Assert.StartsWith("System.Net.Mail.SmtpException", console.ToString())
-        Assert.Single(answered)
+        form.CheckStatusToolStripMenuItem.PerformClick()
+        Assert.Equal(2, answered.Count)
+        Assert.StartsWith("System.Net.Mail.SmtpException", answered(1))
     End Sub
 
     <Fact>

@@ -276,8 +276,7 @@ Public Class servicecheck
                 message.Dispose()
                 mailClient.Dispose()
             Catch excp As System.Exception
-                ' On this manual path, mail errors go only to the console, not to a message box.
-                System.Console.WriteLine(excp.ToString)
+                MsgBox(excp.ToString)
             End Try
         Else
             System.Console.WriteLine("Services are Running fine")
