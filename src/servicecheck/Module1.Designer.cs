@@ -48,6 +48,7 @@ namespace ServiceCheck
                 // Handle the error. Display the error or display a message indicating that a run-time error occurred while the file was being read.
                 Resultstring = Resultstring + "Fehler: " + ex.Message + "\r\n";
                 Console.WriteLine("NOK: " + ex.Message);
+                FileSystem.FileClose(1);
                 ProjectData.ClearProjectError();
             }
             Resultstring = Resultstring + "\r\n\r\nServicechecker Ende: " + Strings.Format(DateAndTime.Now, "dd.MM.yyyy HH:mm:ss");
@@ -60,9 +61,9 @@ namespace ServiceCheck
             try
             {
                 functionReturnValue = true;
-                System.ServiceProcess.ServiceController MyService = new System.ServiceProcess.ServiceController(Servicename);
-                if ((MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.Stopped) | MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.StopPending)))
-                    return false;
+                using (System.ServiceProcess.ServiceController MyService = new System.ServiceProcess.ServiceController(Servicename))
+                    if ((MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.Stopped) | MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.StopPending)))
+                        return false;
             }
             catch (Exception e)
             {
@@ -117,6 +118,7 @@ namespace ServiceCheck
             finally
             {
                 cmd.Dispose();
+                conn.Dispose();
             }
             return functionReturnValue;
         }
