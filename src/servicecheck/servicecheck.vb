@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 Imports System.Net.Mail
 Namespace servicecheck
 Public Class servicecheck
-    Dim s1, s2 As Integer
+    Dim anyRunning, anyDown As Integer
     ''' <summary>
     ''' Status is read once, then the controller is disposed. The result is a snapshot at call time.
     ''' A name with no matching service makes the read throw.
@@ -22,10 +22,10 @@ Public Class servicecheck
         Dim strInstances() As String
         Dim strInstance As String
         'Initialize service flags
-        s1 = 0
+        anyRunning = 0
         ' Both flags are cleared on every call, so they reflect only this pass. With no instances
         ' listed, neither flag is set.
-        s2 = 0
+        anyDown = 0
         Try
             'Get the instances key
             rkLocal = Registry.LocalMachine
@@ -49,13 +49,13 @@ Public Class servicecheck
                     instances.Add("Default")
                     ' Any state other than Running counts as down, including Paused and the
                     ' pending states. Each instance sets exactly one flag.
-                    If GetServiceStatus(strInstance).ToString = "Running" Then s1 = 1 Else s2 = 1
+                    If GetServiceStatus(strInstance).ToString = "Running" Then anyRunning = 1 Else anyDown = 1
                 Else
                     instances.Add(strInstance)
                     Label4.Text = Label4.Text + strInstance + " Instance: " _
                         + GetServiceStatus("mssql$" + strInstance).ToString _
                         + vbCrLf
-                    If GetServiceStatus("mssql$" + strInstance).ToString = "Running" Then s1 = 1 Else s2 = 1
+                    If GetServiceStatus("mssql$" + strInstance).ToString = "Running" Then anyRunning = 1 Else anyDown = 1
                 End If
             Next
 
@@ -80,21 +80,21 @@ Public Class servicecheck
         GetServers()
 
         ' If neither flag is set, no branch matches and the icon keeps its previous image.
-        If s1 = 1 And s2 = 0 Then
+        If anyRunning = 1 And anyDown = 0 Then
             'continue with normal icon
             systray_notify.Icon = My.Resources.running
-        ElseIf s1 = 1 And s2 = 1 Then
+        ElseIf anyRunning = 1 And anyDown = 1 Then
             'change icon and notify
             systray_notify.Icon = My.Resources.running_orange
             systray_notify.BalloonTipText = "One of the SQL Services is down"
-        ElseIf s1 = 0 And s2 = 1 Then
+        ElseIf anyRunning = 0 And anyDown = 1 Then
             systray_notify.Icon = My.Resources._stop
             systray_notify.BalloonTipText = "All SQL Services are down"
         End If
 
         ' A mail goes out on every pass that finds a down service. With the 60000 ms timer, that
         ' is one mail per minute until the service runs again.
-        If s2 = 1 And My.Settings.mailalert = 1 Then
+        If anyDown = 1 And My.Settings.mailalert = 1 Then
             Try
                 ' Create mail client
                 Dim mailClient As New SmtpClient
@@ -207,19 +207,19 @@ Public Class servicecheck
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         GetServers()
 
-        If s1 = 1 And s2 = 0 Then
+        If anyRunning = 1 And anyDown = 0 Then
             'continue with normal icon
             systray_notify.Icon = My.Resources.running
-        ElseIf s1 = 1 And s2 = 1 Then
+        ElseIf anyRunning = 1 And anyDown = 1 Then
             'change icon and notify
             systray_notify.Icon = My.Resources.running_orange
             systray_notify.BalloonTipText = "One of the SQL Services is down"
-        ElseIf s1 = 0 And s2 = 1 Then
+        ElseIf anyRunning = 0 And anyDown = 1 Then
             systray_notify.Icon = My.Resources._stop
             systray_notify.BalloonTipText = "All SQL Services are down"
         End If
 
-        If s2 = 1 And My.Settings.mailalert = 1 Then
+        If anyDown = 1 And My.Settings.mailalert = 1 Then
             Try
                 ' Create mail client
                 Dim mailClient As New SmtpClient
@@ -247,19 +247,19 @@ Public Class servicecheck
     Private Sub CheckStatusToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckStatusToolStripMenuItem.Click
         GetServers()
 
-        If s1 = 1 And s2 = 0 Then
+        If anyRunning = 1 And anyDown = 0 Then
             'continue with normal icon
             systray_notify.Icon = My.Resources.running
-        ElseIf s1 = 1 And s2 = 1 Then
+        ElseIf anyRunning = 1 And anyDown = 1 Then
             'change icon and notify
             systray_notify.Icon = My.Resources.running_orange
             systray_notify.BalloonTipText = "One of the SQL Services is down"
-        ElseIf s1 = 0 And s2 = 1 Then
+        ElseIf anyRunning = 0 And anyDown = 1 Then
             systray_notify.Icon = My.Resources._stop
             systray_notify.BalloonTipText = "All SQL Services are down"
         End If
 
-        If s2 = 1 And My.Settings.mailalert = 1 Then
+        If anyDown = 1 And My.Settings.mailalert = 1 Then
             Try
                 ' Create mail client
                 Dim mailClient As New SmtpClient
