@@ -102,8 +102,7 @@ Public Class servicecheck
                 Dim message As New MailMessage
                 mailClient.Port = My.Settings.serverport
                 mailClient.Host = My.Settings.servername
-                message = New MailMessage
-                message.From = New System.Net.Mail.MailAddress(My.Settings.from)
+                message.From = New MailAddress(My.Settings.from)
                 ' The To collection accepts several addresses separated by commas in this one
                 ' setting.
                 message.To.Add(My.Settings.recipents)
@@ -227,8 +226,7 @@ Public Class servicecheck
                 Dim message As New MailMessage
                 mailClient.Port = My.Settings.serverport
                 mailClient.Host = My.Settings.servername
-                message = New MailMessage
-                message.From = New System.Net.Mail.MailAddress(My.Settings.from)
+                message.From = New MailAddress(My.Settings.from)
                 message.To.Add(My.Settings.recipents)
                 message.Subject = "SQL Server Services Down on " + System.Environment.MachineName
                 message.Body = "One or more instances of SQL Server is NOT RUNNING on " + System.Environment.MachineName + " machine. Please check ASAP"
@@ -267,8 +265,7 @@ Public Class servicecheck
                 Dim message As New MailMessage
                 mailClient.Port = My.Settings.serverport
                 mailClient.Host = My.Settings.servername
-                message = New MailMessage
-                message.From = New System.Net.Mail.MailAddress(My.Settings.from)
+                message.From = New MailAddress(My.Settings.from)
                 message.To.Add(My.Settings.recipents)
                 message.Subject = "SQL Server Services Down on " + System.Environment.MachineName
                 message.Body = "One or more instances of SQL Server is NOT RUNNING on " + System.Environment.MachineName + " machine. Please check ASAP"
