@@ -174,7 +174,7 @@ Public Class servicecheck
         TextBox4.ReadOnly = True
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         CheckBox1.Enabled = True
         TextBox1.ReadOnly = False
         TextBox2.ReadOnly = False
