@@ -36,15 +36,14 @@ namespace ServiceCheck
                     {
                         Resultstring = Resultstring + Servicename + ": \tOK\r\n";
                         Console.WriteLine("OK");
-                    };
+                    }
                 }
                 FileSystem.FileClose(1);
                 // Close file.
             }
-            catch (Exception e)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(e);
-                var ex = e;
+                ProjectData.SetProjectError(ex);
                 // Handle the error. Display the error or display a message indicating that a run-time error occurred while the file was being read.
                 Resultstring = Resultstring + "Fehler: " + ex.Message + "\r\n";
                 Console.WriteLine("NOK: " + ex.Message);
@@ -62,13 +61,12 @@ namespace ServiceCheck
             {
                 functionReturnValue = true;
                 using (System.ServiceProcess.ServiceController MyService = new System.ServiceProcess.ServiceController(Servicename))
-                    if ((MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.Stopped) | MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.StopPending)))
+                    if (MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.Stopped) | MyService.Status.Equals(System.ServiceProcess.ServiceControllerStatus.StopPending))
                         return false;
             }
-            catch (Exception e)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(e);
-                var ex = e;
+                ProjectData.SetProjectError(ex);
                 Console.WriteLine(ex.Message);
                 functionReturnValue = false;
                 ProjectData.ClearProjectError();
@@ -92,7 +90,6 @@ namespace ServiceCheck
             var cmd = new SqlCommand();
             cmd.CommandText = "dbo.SP_SendMail";
             cmd.CommandType = CommandType.StoredProcedure;
-            var table = new DataTable();
             cmd.Parameters.Add(new SqlParameter("@email", SqlDbType.VarChar, 255, ParameterDirection.Input, true, 10, 0, "", DataRowVersion.Proposed, email));
             cmd.Parameters.Add(new SqlParameter("@betreff", SqlDbType.VarChar, 255, ParameterDirection.Input, true, 10, 0, "", DataRowVersion.Proposed, Messagesubject));
             cmd.Parameters.Add(new SqlParameter("@meldung", SqlDbType.VarChar, 1024, ParameterDirection.Input, true, 10, 0, "", DataRowVersion.Proposed, Messagebody));
@@ -107,10 +104,9 @@ namespace ServiceCheck
 
                 Console.WriteLine("Mail gesendet");
             }
-            catch (Exception e)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(e);
-                var ex = e;
+                ProjectData.SetProjectError(ex);
                 functionReturnValue = false;
                 Console.WriteLine(ex.Message);
                 ProjectData.ClearProjectError();
