@@ -77,7 +77,7 @@ Public Class ServiceCheckTests
 
         SetHost("MSSQLSERVER=Stopped", "SQLEXPRESS=Paused")
         form = Start()
-        AssertTray(form, "_stop", "All SQL Services are down")
+        AssertTray(form, "stop", "All SQL Services are down")
         form.Close()
 
         SetHost("MSSQLSERVER=Running", "SQLEXPRESS=Running")
@@ -106,7 +106,7 @@ Public Class ServiceCheckTests
             Application.DoEvents()
         End While
         Assert.Equal("Default Instance: Stopped" + vbCrLf, form.Label4.Text)
-        AssertTray(form, "_stop", "All SQL Services are down")
+        AssertTray(form, "stop", "All SQL Services are down")
     End Sub
 
     <Fact>

@@ -19,7 +19,7 @@ Namespace My.Resources
 
         Friend ReadOnly Property _stop() As System.Drawing.Icon
             Get
-                Return GetIcon("_stop")
+                Return GetIcon("stop")
             End Get
         End Property
     End Module
